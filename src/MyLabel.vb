@@ -26,12 +26,14 @@ Public Class MyLabel
         If sender.tag2 = "P2" Then
             ' The P2 format multiplies by 100, so the entered percentage is divided first: "5" or
             ' "5%" becomes 0.05 and shows as 5.00 percent again.
-            Dim X As Double = Double.Parse(Replace(Me.Text, "%", "")) / 100.0
-            Me.Text = X.ToString(sender.tag2)
+            Dim X As Double
+            Double.TryParse(Replace(Me.Text, "%", ""), X)
+            Me.Text = (X / 100.0).ToString(sender.tag2)
         Else
-            ' Text that is empty or not numeric once "$" is removed makes Double.Parse throw, and
+            ' Text that is empty or not numeric once "$" is removed counts as 0, and
             ' Tag2 is used directly as the format string.
-            Dim X As Double = Double.Parse(Replace(Me.Text, "$", ""))
+            Dim X As Double
+            Double.TryParse(Replace(Me.Text, "$", ""), X)
             Me.Text = X.ToString(sender.tag2)
         End If
     End Sub
