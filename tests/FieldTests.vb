@@ -44,11 +44,12 @@ Public Class FieldTests
     End Sub
 
     <Fact>
-    Public Sub LeavingAnEmptyFieldShowsZero()
+    Public Sub LeavingAFieldWithNoNumberShowsZero()
         MainForm.TextBoxRate.Text = ""
         ClickAndType(MainForm.TextBoxRate)
-        ClickAndType(MainForm.TextBoxBalance)
-        Assert.Equal("0.00 %", MainForm.TextBoxRate.Text)
+        ClickAndType(MainForm.TextBoxBalance, "x")
+        ClickAndType(MainForm.TextBoxRate)
+        Assert.Equal("$0.00", MainForm.TextBoxBalance.Text)
     End Sub
 
     <Fact>
