@@ -1,14 +1,14 @@
 Public Class MyLabel
     Inherits Windows.Forms.Label
 
-    Private hintField As String
+    Private tag2Field As String
 
     Public Property Tag2() As String
         Get
-            Return Me.hintField
+            Return Me.tag2Field
         End Get
         Set(value As String)
-            Me.hintField = value
+            Me.tag2Field = value
         End Set
     End Property
 
